@@ -244,11 +244,13 @@ Public Class SSDRlib
     End Sub
 
     Public Sub RADIO_SliceAdded(ByVal slc As Slice) Handles CurrentRadio.SliceAdded
+        ListOfSlicesChanged = True
         RaiseEvent SliceAdded()
         RaiseEvent SliceListChanged()
     End Sub
 
     Public Sub RADIO_SliceRemoved(ByVal slc As Slice) Handles CurrentRadio.SliceRemoved
+        ListOfSlicesChanged = True
         RaiseEvent SliceRemoved()
         RaiseEvent SliceListChanged()
     End Sub
@@ -713,6 +715,7 @@ Public Class SSDRlib
                 Next
             End If
 
+            ListOfSlicesChanged = False
         End If
 
         tmrSSDR.Enabled = True

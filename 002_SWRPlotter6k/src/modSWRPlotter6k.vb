@@ -237,9 +237,9 @@ Module modSWRPlotter6k
             ' MHz with an SWR of 1.5 gives " 7.100 MHz = 1.50:1". Readings of 10 or more are shown
             ' as ">10:1".
             If avgSWR < 10.0 Then
-                strSWR = Right(Space(6) & Format(dblFreq, "#0.000"), 6) & " MHz = " & Right(Space(4) & Format(avgSWR, "#0.00"), 4) & ":1"
+                strSWR = Microsoft.VisualBasic.Right(Space(6) & Format(dblFreq, "#0.000"), 6) & " MHz = " & Microsoft.VisualBasic.Right(Space(4) & Format(avgSWR, "#0.00"), 4) & ":1"
             Else
-                strSWR = Right(Space(6) & Format(dblFreq, "#0.000"), 6) & " MHz = >10:1"
+                strSWR = Microsoft.VisualBasic.Right(Space(6) & Format(dblFreq, "#0.000"), 6) & " MHz = >10:1"
             End If
             SSDR.Tune = False
             Return True
