@@ -63,10 +63,10 @@ Partial Class frmSWRPlotter6k
         '
         'udPlotNr
         '
-        Me.udPlotNr.AutoSize = False
         Me.udPlotNr.Maximum = 5
         Me.udPlotNr.Minimum = 1
         Me.udPlotNr.Name = "udPlotNr"
+        Me.udPlotNr.NumericUpDownControl.MinimumSize = New System.Drawing.Size(45, 0)
         Me.udPlotNr.Size = New System.Drawing.Size(45, 25)
         '
         'btnPlot
