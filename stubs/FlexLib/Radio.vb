@@ -55,7 +55,7 @@ Public Class Radio
         Connected = True
 
         If (SliceList.Count = 0) Then
-            Dim s As New Slice(Me, 0)
+            Dim s As New Slice(0)
             s.IsTransmitSlice = True
             SliceList.Add(s)
             ActiveSlice = s

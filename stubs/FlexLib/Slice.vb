@@ -2,7 +2,7 @@
 
 Public Class Slice
 
-    Public Sub New(ByVal r As Radio, ByVal intIndex As Integer)
+    Public Sub New(ByVal intIndex As Integer)
         Index = intIndex
         Panadapter = New Panadapter
     End Sub
