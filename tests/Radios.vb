@@ -26,6 +26,30 @@ Module Radios
     End Function
 
     ''' <summary>
+    ''' Runs the action as a user would who closes the message box captioned strCaption; tells
+    ''' whether that box was shown.
+    ''' </summary>
+    Friend Function CloseMessageBox(ByVal strCaption As String, ByVal Action As Action) As Boolean
+        Dim boolShown As Boolean = False
+
+        Using tmrUser As New Windows.Forms.Timer With {.Interval = 20}
+            AddHandler tmrUser.Tick, Sub()
+                                         For Each frm As Form In Application.OpenForms
+                                             If (frm.Visible AndAlso frm.Text = strCaption) Then
+                                                 boolShown = True
+                                                 frm.Close()
+                                                 Exit For
+                                             End If
+                                         Next
+                                     End Sub
+            tmrUser.Start()
+            Action()
+        End Using
+
+        Return boolShown
+    End Function
+
+    ''' <summary>
     ''' Pumps the message loop until the condition holds or the time is up.
     ''' </summary>
     Friend Sub WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal dblSeconds As Double = 5)

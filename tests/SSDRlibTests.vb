@@ -18,6 +18,51 @@ Public Class SSDRlibTests
     End Sub
 
     <Fact>
+    Public Sub NoRadios_RetryThenClose_LeavesTheDialog()
+        Dim intShown As Integer = 0
+        Dim tmrUser As New Timer With {.Interval = 20}
+
+        SetNetwork("")
+        '-- the user answers each "No Radios Found!" dialog: Retry, then Close
+        AddHandler tmrUser.Tick, Sub()
+                                     For Each frm As Form In Application.OpenForms
+                                         If (TypeOf frm Is SSDRlib AndAlso frm.Visible) Then
+                                             intShown += 1
+                                             '-- a third dialog: a radio shows up, so a failing run ends
+                                             If (intShown > 2) Then SetNetwork(FIRST_RADIO) : API.Init()
+                                             DirectCast(frm.Controls.Find(If(intShown = 1, "btnRetry", "btnClose"), True)(0), Button).PerformClick()
+                                             Exit For
+                                         End If
+                                     Next
+                                 End Sub
+        tmrUser.Start()
+
+        Using ssdr As New SSDRlib("Tests", "1.0.0", New Bitmap(50, 50), "", True, 1)
+            tmrUser.Stop()
+            Assert.Equal(2, intShown)
+            Assert.False(ssdr.RadioConnected())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RadioList_ARadioLeaving_KeepsTheConnectedOneForInfoAndReconnect()
+        SetNetwork(FIRST_RADIO & ";" & SECOND_RADIO & ";" & "FLEX-6700|N2CALL|Club|5555-6666")
+
+        Using ssdr As New SSDRlib("Tests", "1.0.0", New Bitmap(50, 50), "3333-4444", True)
+            API.RadioList.RemoveAt(0)
+            ssdr.API_RadioRemoved()
+            Assert.Equal("FLEX-6400 - N1CALL - Portable  (s/n 3333-4444)", ssdr.CurrentRadioInfo)
+
+            '-- the link drops: the timer connects to the same radio again
+            ssdr.CurrentRadio.Connected = False
+            Assert.False(ssdr.CheckRadioConnection())
+            Assert.Null(ssdr.CurrentRadio)
+            WaitFor(Function() ssdr.RadioConnected())
+            Assert.Equal("3333-4444", ssdr.CurrentRadio.Serial)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CurrentVersion_IsTheSmartSDRItemCutToThreeParts()
         Using ssdr As SSDRlib = ConnectSSDR()
             ssdr.CurrentRadio.Versions = "PSoC-MBTRX=1.2.3.4#SmartSDR-MB=2.4.9.24#FPGA-MB=0.0.31.1"
@@ -41,6 +86,12 @@ Public Class SSDRlibTests
 
             '-- volts were reported four times too high before version 1.11.1
             ssdr.CurrentRadio.Versions = "SmartSDR-MB=1.10.16.174"
+            WaitFor(Function() ssdr.Volts < 13)
+            Assert.Equal(3.45F, ssdr.Volts, 3)
+            ssdr.CurrentRadio.Versions = "SmartSDR-MB=1.11.1.0"
+            WaitFor(Function() ssdr.Volts > 13)
+            Assert.Equal(13.8F, ssdr.Volts)
+            ssdr.CurrentRadio.Versions = "SmartSDR-MB=1.9.2.100"
             WaitFor(Function() ssdr.Volts < 13)
             Assert.Equal(3.45F, ssdr.Volts, 3)
 
@@ -130,12 +181,15 @@ Public Class SSDRlibTests
             Dim mem As Memory = Nothing
             Dim mem2 As Memory = Nothing
             Dim strMsg As String = ""
+            Dim intAdded As Integer = 0
 
             '-- the program tells SSDRlib when the radio has removed a memory
             AddHandler ssdr.MemoryRemoved, Sub() ssdr._memoryremoved = True
+            AddHandler ssdr.MemoryAdded, Sub() intAdded += 1
 
             Assert.True(ssdr.AddMemory(mem))
             Assert.NotNull(mem)
+            Assert.Equal(1, intAdded)
             Assert.Empty(ssdr.MemoryList)           'NO FREQUENCY YET
 
             Dim values As New Memory(ssdr.CurrentRadio) With {

@@ -1,4 +1,6 @@
+Imports System.Globalization
 Imports System.IO
+Imports System.Threading
 Imports SWRPlotter6k
 
 Public Class SWRPlotter6kTests
@@ -63,6 +65,17 @@ Public Class SWRPlotter6kTests
             Assert.True(LoadSetupFile(SetupFileName))
             Assert.Equal(35, NrPoints)
             Assert.Equal(3, ITU_Region)
+
+            '-- a setup file made where the decimal mark is a comma reads back there
+            Dim ciUser As CultureInfo = Thread.CurrentThread.CurrentCulture
+            Try
+                Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+                File.Delete(SetupFileName)
+                Assert.True(LoadSetupFile(SetupFileName))
+                Assert.Equal(0.25D, Delay)
+            Finally
+                Thread.CurrentThread.CurrentCulture = ciUser
+            End Try
         End Using
     End Sub
 
@@ -165,6 +178,16 @@ Public Class SWRPlotter6kTests
             dlg.Show()
             WaitFor(Function() dlg.dgvBandLimits.Rows.Count > 0)
             Assert.Equal(11, dlg.dgvBandLimits.Rows.Count)
+
+            '-- a limit that is no number: Save and another region tell so and keep the dialog as it is
+            dlg.dgvBandLimits.Rows(1).Cells(1).Value = "3.5x"
+            Assert.True(CloseMessageBox("ERROR SAVING BAND LIMITS!", Sub() dlg.btnSave.PerformClick()))
+            Assert.Equal(DialogResult.None, dlg.DialogResult)
+            Assert.True(CloseMessageBox("ERROR SAVING BAND LIMITS!", Sub() dlg.btnRegion3.PerformClick()))
+            Assert.Equal(1, dlg.ITURegion)
+            Assert.Equal("3.5x", dlg.dgvBandLimits.Rows(1).Cells(1).Value)
+            dlg.dgvBandLimits.Rows(1).Cells(1).Value = "3.500"
+
             dlg.dgvBandLimits.Rows(0).Cells(1).Value = "1.830"
             dlg.udPower.Value = 8
             dlg.btnSave.PerformClick()
@@ -180,6 +203,63 @@ Public Class SWRPlotter6kTests
             Assert.True(LoadBandLimitsFile(BandLimitsFileName, dt))
             Assert.Equal(1.83, dt.Select("Region = 1 AND Band = 160")(0)("LowLimit"))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Common_CaseTests_PeriodStrings_AndTheCSVFileIsLetGo()
+        Dim strFile As String = Path.Combine(Path.GetTempPath(), "SWRPlotter6kTests.csv")
+        Dim strHeader() As String = Nothing
+        Dim lstRows As New List(Of String())
+
+        Assert.True(IsLowerCase("a"))
+        Assert.False(IsLowerCase("A"))
+        Assert.True(IsUpperCase("A"))
+        Assert.False(IsUpperCase("a"))
+
+        Assert.Equal(Date.FromOADate(0).AddDays(2).AddHours(3), GetTimeFromString("2 days|3 hours"))
+        Assert.Equal(Date.FromOADate(0).AddYears(1).AddMonths(2), GetTimeFromString("1 Year 2 Months"))
+        Assert.Equal(Date.FromOADate(0).AddSeconds(5).AddDays(2), GetTimeFromString("5 seconds 2 days"))
+        Assert.Equal(Date.FromOADate(0).AddMinutes(5).AddSeconds(6), GetTimeFromString("5m6s"))
+
+        File.WriteAllText(strFile, "Band,Low" & vbLf & "20,14.0" & vbLf)
+        Assert.True(ReadCSVfile(strFile, True, strHeader, lstRows))
+        Assert.Equal({"Band", "Low"}, strHeader)
+        Assert.Equal({"20", "14.0"}, Assert.Single(lstRows))
+        Using fs As New FileStream(strFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        End Using
+        File.Delete(strFile)
+    End Sub
+
+    <Fact>
+    Public Sub WebSiteIsAvailable_AskedAgainAndAgain_AnswersEachTime()
+        Dim lsnFree As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        lsnFree.Start()
+        Dim intPort As Integer = CType(lsnFree.LocalEndpoint, Net.IPEndPoint).Port
+        lsnFree.Stop()
+
+        Dim lsnSite As New Net.HttpListener
+        lsnSite.Prefixes.Add("http://localhost:" & intPort & "/")
+        lsnSite.Start()
+        Dim thrSite As New Thread(Sub()
+                                      While lsnSite.IsListening
+                                          Try
+                                              Dim ctx As Net.HttpListenerContext = lsnSite.GetContext()
+                                              Dim bytPage() As Byte = New Byte(99999) {}
+                                              ctx.Response.ContentLength64 = bytPage.Length
+                                              ctx.Response.OutputStream.Write(bytPage, 0, bytPage.Length)
+                                              ctx.Response.Close()
+                                          Catch ex As Exception
+                                          End Try
+                                      End While
+                                  End Sub) With {.IsBackground = True}
+        thrSite.Start()
+
+        '-- an answer left open keeps one of the two connections to the host
+        For i As Integer = 1 To 4
+            Dim strMsg As String = ""
+            Assert.True(WebSiteIsAvailable("http://localhost:" & intPort & "/", strMsg), strMsg)
+        Next
+        lsnSite.Stop()
     End Sub
 
     <Fact>

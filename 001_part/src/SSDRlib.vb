@@ -32,6 +32,8 @@ Public Class SSDRlib
         boolRetry = False
 
         Do
+            boolRetry = False
+
             'WAIT FOR RADIOS TO SHOW UP ON THE NETWORK
             DoneTime = DateAdd(DateInterval.Second, TimeOut, Now())
             While (API.RadioList.Count = 0 And Now < DoneTime)
@@ -112,13 +114,6 @@ Public Class SSDRlib
             Me.Close()
             Exit Sub
         End If
-
-        'SET  ROUTINES TO HANDLE RADIO EVENTS
-        AddHandler CurrentRadio.SliceAdded, AddressOf RADIO_SliceAdded
-        AddHandler CurrentRadio.SliceRemoved, AddressOf RADIO_SliceRemoved
-
-        AddHandler CurrentRadio.MemoryAdded, AddressOf RADIO_MemoryAdded
-        AddHandler CurrentRadio.MemoryRemoved, AddressOf RADIO_MemoryRemoved
 
         'INITIALIZE TIMER
         tmrSSDR.Interval = 100
@@ -222,11 +217,13 @@ Public Class SSDRlib
     End Property
 
     Public Sub API_RadioAdded()
+        If (Not IsNothing(CurrentRadio)) Then ConnectedRadioIndex = API.RadioList.IndexOf(CurrentRadio)
         GetListOfRadios(ListOfRadios)
         RadioListChanged = True
     End Sub
 
     Public Sub API_RadioRemoved()
+        If (Not IsNothing(CurrentRadio)) Then ConnectedRadioIndex = API.RadioList.IndexOf(CurrentRadio)
         GetListOfRadios(ListOfRadios)
         RadioListChanged = True
     End Sub
@@ -266,7 +263,9 @@ Public Class SSDRlib
     End Sub
 
     Public Sub RADIO_VoltsDataReady(ByVal lclVolts As Single) Handles CurrentRadio.VoltsDataReady
-        If (CurrentVersion < "1.11.1") Then
+        Dim verRadio As Version = Nothing
+
+        If (Not Version.TryParse(CurrentVersion, verRadio) OrElse verRadio < New Version(1, 11, 1)) Then
             Volts = lclVolts / 4
         Else
             Volts = lclVolts
@@ -742,6 +741,10 @@ Public Class SSDRlib
             End While
 
             mem = CurrentRadio.FindMemoryByIndex(lclMemory.Index)
+            If (IsNothing(mem)) Then
+                Throw New ApplicationException("TIMEOUT ERROR:  AddMemory function timed out!")
+            End If
+
             Return True
 
         Catch ex As Exception
@@ -1039,7 +1042,9 @@ Public Class SSDRlib
             End If
 
             strTempMsg = ""
-            CheckRadioConnection(strTempMsg)
+            If (CheckRadioConnection(strTempMsg) = False) Then
+                Throw New Exception(strTempMsg)
+            End If
 
             'CHECK FOR INPUT SLICE
             If (IsNothing(strSlice)) Then
@@ -1087,7 +1092,9 @@ Public Class SSDRlib
             End If
 
             strTempMsg = ""
-            CheckRadioConnection(strTempMsg)
+            If (CheckRadioConnection(strTempMsg) = False) Then
+                Throw New Exception(strTempMsg)
+            End If
 
             'CHECK FOR INPUT SLICE
             If (IsNothing(intSlice)) Then

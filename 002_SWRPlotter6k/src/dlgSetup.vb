@@ -85,7 +85,10 @@ Friend Class dlgSetup
     Private Sub btnRegion_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRegion3.Click, btnRegion2.Click, btnRegion1.Click
 
         ' save the current region (as shown in the datagridview) back to the Band Limits datatable
-        Call SaveRegion(Me.ITURegion, Me.BandLimits)
+        If Not SaveRegion(Me.ITURegion, Me.BandLimits, Me.ErrorMessage) Then
+            MsgBox(Me.ErrorMessage, MsgBoxStyle.Exclamation, "ERROR SAVING BAND LIMITS!")
+            Exit Sub
+        End If
 
         ' select the new region based upon the button clicked
         Me.ITURegion = CInt(Replace(sender.name, "btnRegion", ""))
@@ -114,7 +117,10 @@ Friend Class dlgSetup
         Me.Delay = Me.udDelay.Value
 
         ' save the current region (as shown in the datagridview) back to the Band Limits datatable
-        Call SaveRegion(Me.ITURegion, Me.BandLimits)
+        If Not SaveRegion(Me.ITURegion, Me.BandLimits, Me.ErrorMessage) Then
+            MsgBox(Me.ErrorMessage, MsgBoxStyle.Exclamation, "ERROR SAVING BAND LIMITS!")
+            Exit Sub
+        End If
 
         ' close the form
         Me.DialogResult = Windows.Forms.DialogResult.OK

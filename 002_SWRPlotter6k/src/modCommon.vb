@@ -767,6 +767,8 @@ Module modCommon
                     Case "A" To "Z"
                         ' VALUE IS ALPHABETIC - EVALUATE
                         shTmp = CShort(Asc(sht) - 65 + 10)
+                    Case Else
+                        shTmp = N 'NEITHER - NOT A VALID DIGIT
                 End Select
 
                 ' SEE IF THE SINGLE Base-N DIGIT IS VALID GIVEN THE VALUE OF 'N'...
@@ -1102,36 +1104,38 @@ Module modCommon
         End If
 
         ' Next, convert the period names to date interval codes...
-        DateTimeString = Replace(DateTimeString, " ", "")
-        ' Each Replace changes only the first match (count 1) and ignores case. Longer spellings
-        ' come before their prefixes, so "YEARS" is used up whole before "Y" is tried.
+        ' The "|" between items goes too, as each interval code below ends with its own bar.
+        DateTimeString = UCase(Replace(Replace(DateTimeString, " ", ""), "|", ""))
+        ' Each Replace changes only the first match (count 1). All longer spellings come before the
+        ' one-letter ones, so "YEARS" is used up whole before "Y" is tried and "DAYS" keeps its "Y".
+        ' The one-letter ones match case, so they never take a letter of the lower-case codes.
         DateTimeString = Replace(DateTimeString, "YEARS", ",yyyy|", , 1)
         DateTimeString = Replace(DateTimeString, "YEAR", ",yyyy|", , 1)
         DateTimeString = Replace(DateTimeString, "YR", ",yyyy|", , 1)
-        DateTimeString = Replace(DateTimeString, "Y", ",yyyy|", , 1)
         DateTimeString = Replace(DateTimeString, "MONTHS", ",m|", , 1)
         DateTimeString = Replace(DateTimeString, "MONTH", ",m|", , 1)
         DateTimeString = Replace(DateTimeString, "MON", ",m|", , 1)
         DateTimeString = Replace(DateTimeString, "DAYS", ",d|", , 1)
         DateTimeString = Replace(DateTimeString, "DAY", ",d|", , 1)
-        DateTimeString = Replace(DateTimeString, "D", ",d|", , 1)
         DateTimeString = Replace(DateTimeString, "HOURS", ",h|", , 1)
         DateTimeString = Replace(DateTimeString, "HOUR", ",h|", , 1)
         DateTimeString = Replace(DateTimeString, "HRS", ",h|", , 1)
         DateTimeString = Replace(DateTimeString, "HR", ",h|", , 1)
-        DateTimeString = Replace(DateTimeString, "H", ",h|", , 1)
         DateTimeString = Replace(DateTimeString, "MINUTES", ",n|", , 1)
         DateTimeString = Replace(DateTimeString, "MINUTE", ",n|", , 1)
         DateTimeString = Replace(DateTimeString, "MINS", ",n|", , 1)
         DateTimeString = Replace(DateTimeString, "MIN", ",n|", , 1)
-        ' A bare "M" means minutes. Months must be written as MON or longer, because those
-        ' spellings are replaced earlier.
-        DateTimeString = Replace(DateTimeString, "M", ",n|", , 1)
         DateTimeString = Replace(DateTimeString, "SECONDS", ",s|", , 1)
         DateTimeString = Replace(DateTimeString, "SECOND", ",s|", , 1)
         DateTimeString = Replace(DateTimeString, "SECS", ",s|", , 1)
         DateTimeString = Replace(DateTimeString, "SEC", ",s|", , 1)
-        DateTimeString = Replace(DateTimeString, "S", ",s|", , 1)
+        DateTimeString = Replace(DateTimeString, "Y", ",yyyy|", , 1, CompareMethod.Binary)
+        DateTimeString = Replace(DateTimeString, "D", ",d|", , 1, CompareMethod.Binary)
+        DateTimeString = Replace(DateTimeString, "H", ",h|", , 1, CompareMethod.Binary)
+        ' A bare "M" means minutes. Months must be written as MON or longer, because those
+        ' spellings are replaced earlier.
+        DateTimeString = Replace(DateTimeString, "M", ",n|", , 1, CompareMethod.Binary)
+        DateTimeString = Replace(DateTimeString, "S", ",s|", , 1, CompareMethod.Binary)
         ' Trailing bars are trimmed so that Split gives no empty last part. Example: "2D3H"
         ' becomes "2,d|3,h|" and then "2,d|3,h", which adds 2 days and then 3 hours to the zero
         ' date.
@@ -1228,7 +1232,7 @@ Module modCommon
 
     Friend Function IsLowerCase(ByRef xChar As String) As Boolean
         Dim pChar As String = Left(xChar, 1)
-        If pChar >= "a" And pChar <= "z" Then
+        If String.CompareOrdinal(pChar, "a") >= 0 And String.CompareOrdinal(pChar, "z") <= 0 Then
             Return True
         Else
             Return False
@@ -1274,7 +1278,7 @@ Module modCommon
 
     Friend Function IsUpperCase(ByRef xChar As String) As Boolean
         Dim pChar As String = Left(xChar, 1)
-        If pChar >= "A" And pChar <= "Z" Then
+        If String.CompareOrdinal(pChar, "A") >= 0 And String.CompareOrdinal(pChar, "Z") <= 0 Then
             Return True
         Else
             Return False
@@ -1377,6 +1381,7 @@ Module modCommon
                     ' Skip malformed lines until a valid record is encountered.
                 End Try
             End While
+            CSV_Reader.Close()
             Return True
 
         Catch ex As Exception
@@ -1543,10 +1548,12 @@ Module modCommon
             ' get the webresponse
             Dim webResponseObject As System.Net.WebResponse = webRequestObject.GetResponse
             ' if no error has occured by now, everything is ok.
+            webResponseObject.Close()
             Return True
 
         Catch ex As System.Net.WebException
 
+            If Not IsNothing(ex.Response) Then ex.Response.Close()
             ErrMsg = ex.Message
             Return False
 
@@ -1736,12 +1743,12 @@ Module modCommon
         Window.WindowState = FormWindowState.Normal
         Dim ScreenPos As Rectangle = Screen.GetWorkingArea(NewPosition)
         ' Keeps the right and bottom edges inside the working area of the screen that holds the
-        ' point. Example: X 1800, right edge 1920, width 400 gives X 1520. The Max step then stops
-        ' negatives at 0.
+        ' point. Example: X 1800, right edge 1920, width 400 gives X 1520. The Max step then keeps
+        ' the left and top edges inside it too.
         Dim X As Integer = Math.Min(NewPosition.X, ScreenPos.Right - Window.Width)
         Dim Y As Integer = Math.Min(NewPosition.Y, ScreenPos.Bottom - Window.Height)
-        X = Math.Max(X, 0)
-        Y = Math.Max(Y, 0)
+        X = Math.Max(X, ScreenPos.Left)
+        Y = Math.Max(Y, ScreenPos.Top)
         Window.Location = New Point(X, Y)
     End Sub
 
@@ -1760,6 +1767,7 @@ Module modCommon
 
         ' The wait below is a busy loop that runs for dt seconds at this priority. With EventsOK
         ' False no messages are pumped, so the windows don't respond until it ends.
+        Dim OldPriority As System.Threading.ThreadPriority = System.Threading.Thread.CurrentThread.Priority
         System.Threading.Thread.CurrentThread.Priority = System.Threading.ThreadPriority.Highest
 
         ' SETUP THE VARIABLES:  CurrentTicks HOLDS THE # OF TICKS WHEN CALLED,
@@ -1791,6 +1799,8 @@ Module modCommon
             ' Process events - so many as we can...
             If EventsOK Then Application.DoEvents()
         Loop
+
+        System.Threading.Thread.CurrentThread.Priority = OldPriority
 
     End Sub
 

@@ -189,7 +189,7 @@ Module modSWRPlotter6k
             dt.Columns.Add(dCol)
 
             dt.Rows.Add(NameOf(AutoConnect), DEFAULT_AutoConnect.ToString)
-            dt.Rows.Add(NameOf(Delay), "0.25")
+            dt.Rows.Add(NameOf(Delay), DEFAULT_Delay.ToString)
             dt.Rows.Add(NameOf(ITU_Region), CStr(DEFAULT_ITU_Region))
             dt.Rows.Add(NameOf(MaxSWR), CStr(DEFAULT_MaxSWR))
             dt.Rows.Add("MainWindowPosition", "0,0")
@@ -246,6 +246,7 @@ Module modSWRPlotter6k
 
         Catch ex As Exception
             ErrMsg = ex.Message
+            If Not IsNothing(SSDR) Then SSDR.Tune = False
             avgSWR = 0
             strSWR = ""
             Return False
