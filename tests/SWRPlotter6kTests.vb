@@ -95,6 +95,17 @@ Public Class SWRPlotter6kTests
             Assert.True(LoadBandLimitsFile(BandLimitsFileName, dt))
             Assert.Equal(31, dt.Rows.Count)
             Assert.Equal(14.3, dt.Select("Region = 2 AND Band = 20")(0)("HighLimit"))
+
+            '-- the default file reads the same where the decimal mark is a comma
+            Dim ciUser As CultureInfo = Thread.CurrentThread.CurrentCulture
+            Try
+                Thread.CurrentThread.CurrentCulture = New CultureInfo("de-DE")
+                File.Delete(BandLimitsFileName)
+                Assert.True(LoadBandLimitsFile(BandLimitsFileName, dt))
+                Assert.Equal(14.35, dt.Select("Region = 2 AND Band = 20")(0)("HighLimit"))
+            Finally
+                Thread.CurrentThread.CurrentCulture = ciUser
+            End Try
         End Using
     End Sub
 

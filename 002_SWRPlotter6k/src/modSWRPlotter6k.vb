@@ -278,7 +278,7 @@ Module modSWRPlotter6k
             For i As Integer = 1 To lines.Length - 1
                 items = Split(lines(i), "|")
                 dt.Rows.Add(Integer.Parse(items(0)), Integer.Parse(items(1)),
-                            Double.Parse(items(2)), Double.Parse(items(3)))
+                            Double.Parse(items(2), CultureInfo.InvariantCulture), Double.Parse(items(3), CultureInfo.InvariantCulture))
             Next
             dt.AcceptChanges()
 
@@ -336,10 +336,10 @@ Module modSWRPlotter6k
                 s(1) = band.ToString
 
                 bdLow = CDbl(lstSorted(i)("LowLimit"))
-                s(2) = bdLow.ToString
+                s(2) = bdLow.ToString(CultureInfo.InvariantCulture)
 
                 bdHigh = CDbl(lstSorted(i)("HighLimit"))
-                s(3) = bdHigh.ToString
+                s(3) = bdHigh.ToString(CultureInfo.InvariantCulture)
 
                 items(i + 1) = Join(s, "|")
             Next
