@@ -365,8 +365,8 @@ Public Class SSDRlib
     Public ReadOnly Property CurrentVersion As String
         Get
             Dim i As Integer,
-                strTemp() As String,
-                strTempp() As String
+                strVersions() As String,
+                strPair() As String
 
             'ADAPTED FROM FLEX CODE IN RADIO.RADCOMMANDTOKEN
 
@@ -376,24 +376,24 @@ Public Class SSDRlib
                 Return String.Empty
             End If
 
-            strTemp = Split(CurrentRadio.Versions, "#")
-            For i = 0 To strTemp.Length - 1
+            strVersions = Split(CurrentRadio.Versions, "#")
+            For i = 0 To strVersions.Length - 1
 
-                If (strTemp(i) Like "SmartSDR*") Then
+                If (strVersions(i) Like "SmartSDR*") Then
 
-                    strTempp = Split(strTemp(i), "=")
-                    If (strTempp.Length < 2) Then
+                    strPair = Split(strVersions(i), "=")
+                    If (strPair.Length < 2) Then
 
                         Return String.Empty
                     Else
 
-                        While (strTempp(1).Count(Function(c) c = ".") > 2)
+                        While (strPair(1).Count(Function(c) c = ".") > 2)
 
-                            strTempp(1) = Microsoft.VisualBasic.Left(strTempp(1), strTempp(1).Length - 1)
+                            strPair(1) = Microsoft.VisualBasic.Left(strPair(1), strPair(1).Length - 1)
 
                         End While
 
-                        Return strTempp(1)
+                        Return strPair(1)
                     End If
 
                 End If

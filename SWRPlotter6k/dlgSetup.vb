@@ -194,8 +194,8 @@ Friend Class dlgSetup
         Dim dr As DataRow
         Dim dRows() As DataRow
         Dim intBand As Integer = 0
-        Dim dscLow As Double = 0
-        Dim dscHigh As Double = 0
+        Dim dblLow As Double = 0
+        Dim dblHigh As Double = 0
         Dim objItems() As Object
         Dim strItem(2) As Object
         Dim intX As Integer
@@ -227,15 +227,15 @@ Friend Class dlgSetup
             intBand = CInt(objItems(1))
             ' Column positions are fixed: Region, Band, low limit, high limit. SaveRegion writes
             ' them back in the same order.
-            dscLow = CDbl(objItems(2))
-            dscHigh = CDbl(objItems(3))
+            dblLow = CDbl(objItems(2))
+            dblHigh = CDbl(objItems(3))
 
             ' set the values to the grid's strings 
             strItem(0) = CStr(intBand) & "m"
             ' Three decimals, e.g. 14.35 becomes "14.350". SaveRegion reads this text back with
             ' CDbl in the same culture.
-            strItem(1) = dscLow.ToString("0.000")
-            strItem(2) = dscHigh.ToString("0.000")
+            strItem(1) = dblLow.ToString("0.000")
+            strItem(2) = dblHigh.ToString("0.000")
 
             ' add the band limit to the grid
             Me.dgvBandLimits.Rows.Add(strItem)
@@ -248,12 +248,12 @@ Friend Class dlgSetup
 
         ' saves the current region data from the datagrid_view {as shown} back to the Band Limits DataTable
 
-        Dim strBand As String
+        Dim strFilter As String
         Dim objRows As DataRow()
         Dim intBand As Integer
         Dim strRegion As String = intRegion.ToString
-        Dim dscHigh As Double
-        Dim dscLow As Double
+        Dim dblHigh As Double
+        Dim dblLow As Double
 
         Try
 
@@ -262,18 +262,18 @@ Friend Class dlgSetup
 
                 ' read the band, high and low limits
                 intBand = CInt(Replace(CStr(dgvr.Cells(0).Value), "m", ""))
-                dscLow = CDbl(dgvr.Cells(1).Value)
-                dscHigh = CDbl(dgvr.Cells(2).Value)
+                dblLow = CDbl(dgvr.Cells(1).Value)
+                dblHigh = CDbl(dgvr.Cells(2).Value)
 
                 ' select the row from the datatable
-                strBand = "Region=" & strRegion & " AND Band=" & intBand.ToString
+                strFilter = "Region=" & strRegion & " AND Band=" & intBand.ToString
 
                 ' Exactly one row is expected for each region and band. If none matches, the index
                 ' fails and the error is caught below.
-                objRows = dt.Select(strBand)
+                objRows = dt.Select(strFilter)
 
                 ' Set the data values
-                objRows(0).ItemArray = New Object() {intRegion, intBand, dscLow, dscHigh}
+                objRows(0).ItemArray = New Object() {intRegion, intBand, dblLow, dblHigh}
 
             Next
             ' Marks every row unchanged, so the table keeps no pending edits after a save.
@@ -304,31 +304,31 @@ Friend Class dlgSetup
         Me.dgvBandLimits.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
         ' Band Column
-        Dim intColumn As New DataGridViewTextBoxColumn
-        intColumn.Name = "colBand"
-        intColumn.HeaderText = "Band"
-        intColumn.DataPropertyName = "Band"
-        intColumn.Width = 60
+        Dim colBand As New DataGridViewTextBoxColumn
+        colBand.Name = "colBand"
+        colBand.HeaderText = "Band"
+        colBand.DataPropertyName = "Band"
+        colBand.Width = 60
         ' Read-only because SaveRegion uses the band text to find the table row.
-        intColumn.ReadOnly = True  ' to be readonly (not changed)
-        Me.dgvBandLimits.Columns.Add(intColumn)
+        colBand.ReadOnly = True  ' to be readonly (not changed)
+        Me.dgvBandLimits.Columns.Add(colBand)
 
         ' Low Limit
-        Dim sglColumn As New DataGridViewTextBoxColumn
-        sglColumn.Name = "colLowLimit"
-        sglColumn.HeaderText = "Low Limit" & vbNewLine & "(MHz)"
-        sglColumn.DataPropertyName = "LowLimit"
-        sglColumn.Width = 120
-        Me.dgvBandLimits.Columns.Add(sglColumn)
+        Dim colLowLimit As New DataGridViewTextBoxColumn
+        colLowLimit.Name = "colLowLimit"
+        colLowLimit.HeaderText = "Low Limit" & vbNewLine & "(MHz)"
+        colLowLimit.DataPropertyName = "LowLimit"
+        colLowLimit.Width = 120
+        Me.dgvBandLimits.Columns.Add(colLowLimit)
 
         ' High Limit
-        Dim sghColumn As New DataGridViewTextBoxColumn
+        Dim colHighLimit As New DataGridViewTextBoxColumn
 
-        sghColumn.Name = "colHighLimit"
-        sghColumn.HeaderText = "High Limit" & vbNewLine & "(MHz)"
-        sghColumn.DataPropertyName = "HighLimit"
-        sghColumn.Width = 120
-        Me.dgvBandLimits.Columns.Add(sghColumn)
+        colHighLimit.Name = "colHighLimit"
+        colHighLimit.HeaderText = "High Limit" & vbNewLine & "(MHz)"
+        colHighLimit.DataPropertyName = "HighLimit"
+        colHighLimit.Width = 120
+        Me.dgvBandLimits.Columns.Add(colHighLimit)
 
         ' set the grid lines to show cell borders
         Me.dgvBandLimits.ColumnHeadersBorderStyle = DataGridViewHeaderBorderStyle.Single

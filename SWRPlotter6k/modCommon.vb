@@ -739,9 +739,9 @@ Module modCommon
         ' Returns the base-10 value as a string, or "-1" for a bad base, an empty input or a digit
         ' not below N. Example: "1F" with N 16 gives 1*16+15 = 31, so "31".
         Dim Base10 As Integer
-        Dim shTmp2 As String
-        Dim sht As String
-        Dim shTmp As Short = 0
+        Dim strDigits As String
+        Dim strDigit As String
+        Dim shDigit As Short = 0
         ' This "-1" is what comes back when BaseN is empty, because the loop body never runs.
         FromBaseN = CStr(-1)
         Dim KeepGoing As Boolean = False
@@ -751,28 +751,28 @@ Module modCommon
             FromBaseN = CStr(-1)
         Else
 
-            ' POINT shTmp2 TO BaseN VALUE
-            shTmp2 = BaseN
+            ' POINT strDigits TO BaseN VALUE
+            strDigits = BaseN
             Base10 = 0
             KeepGoing = True
 
             ' TEST FOR FIRST CHARACTER IN THE LOOP CONDITION - THEN KEEP ON WORKING...
-            Do While Len(shTmp2) > 0 And KeepGoing
+            Do While Len(strDigits) > 0 And KeepGoing
 
-                ' COLLECT ONE CHARACTER FORM THE LEFT OF shTmp2...
-                sht = Left(shTmp2, 1)
-                Select Case sht
+                ' COLLECT ONE CHARACTER FORM THE LEFT OF strDigits...
+                strDigit = Left(strDigits, 1)
+                Select Case strDigit
                     Case "0" To "9"
-                        shTmp = CShort(Val(sht)) 'VALUE IS NUMERIC - EVALUATE
+                        shDigit = CShort(Val(strDigit)) 'VALUE IS NUMERIC - EVALUATE
                     Case "A" To "Z"
                         ' VALUE IS ALPHABETIC - EVALUATE
-                        shTmp = CShort(Asc(sht) - 65 + 10)
+                        shDigit = CShort(Asc(strDigit) - 65 + 10)
                     Case Else
-                        shTmp = N 'NEITHER - NOT A VALID DIGIT
+                        shDigit = N 'NEITHER - NOT A VALID DIGIT
                 End Select
 
                 ' SEE IF THE SINGLE Base-N DIGIT IS VALID GIVEN THE VALUE OF 'N'...
-                If shTmp > N - 1 Then
+                If shDigit > N - 1 Then
 
                     ' NOT VALID - FLAG ERROR CONDITION...
                     FromBaseN = CStr(-1)
@@ -780,10 +780,10 @@ Module modCommon
                 Else
 
                     ' VALID - KEEP ON TRUCKING...
-                    Base10 = N * Base10 + shTmp
+                    Base10 = N * Base10 + shDigit
 
-                    ' RE-POINT shTmp2 TO LEFT-MOST SUBSTRING STARTING AT POSITION TWO...
-                    shTmp2 = Mid(shTmp2, 2)
+                    ' RE-POINT strDigits TO LEFT-MOST SUBSTRING STARTING AT POSITION TWO...
+                    strDigits = Mid(strDigits, 2)
 
                     ' RETURN SUCCESSFUL RESULT...
                     FromBaseN = Trim(Str(Base10))
@@ -1241,9 +1241,9 @@ Module modCommon
 
     ' Check if a form is open or not.
     Friend Function IsOpenForm(ByVal strForm As String) As Boolean
-        For Each strFormName As Form In Application.OpenForms
+        For Each frmOpen As Form In Application.OpenForms
             ' Compares the form's Name (not its caption), without regard to case.
-            If strFormName.Name = strForm Then Return True
+            If frmOpen.Name = strForm Then Return True
         Next
         Return False
     End Function
@@ -1500,8 +1500,8 @@ Module modCommon
         ' Example: "31" with N 16 gives "1F". Zero gives "", because the loop needs T > 0. A
         ' fractional input is rounded by CInt before conversion.
         Dim T As Integer
-        Dim shTmp As Short
-        Dim strTmp As String
+        Dim shDigit As Short
+        Dim strDigit As String
 
         ' SEE IF THE BASE IS VALID...
         If N < 2 Or N > 36 Then Return "<error>"
@@ -1516,17 +1516,17 @@ Module modCommon
         T = CInt(Val(Base10))
         Do While T > 0
 
-            shTmp = CShort(T Mod N)
-            Select Case shTmp
+            shDigit = CShort(T Mod N)
+            Select Case shDigit
                 Case 0 To 9
                     ' 0 to 9 map to "0" to "9", and 10 to 35 map to "A" to "Z".
-                    strTmp = CStr(Chr(shTmp + 48))
+                    strDigit = CStr(Chr(shDigit + 48))
                 Case Else
-                    strTmp = CStr(Chr(shTmp + 65 - 10))
+                    strDigit = CStr(Chr(shDigit + 65 - 10))
             End Select
 
             ' COLLECT ANOTHER STRING ELEMENT FROM LEFT SIDE OF ToBase
-            ToBaseN = strTmp + ToBaseN
+            ToBaseN = strDigit + ToBaseN
 
             ' INDEX THE VALUE TO BE CONVERTED...
             T = T \ N
@@ -1698,16 +1698,16 @@ Module modCommon
 
         ' Setup the error message.
         Dim ErrMsg As String = MyName & " v" & MyVersion & " (" & MyReleaseDate & ") -- " & Format(Now, "yyyy-MM-dd HH:mm:ss (zzz)")
-        Dim itemp As Integer = ErrMsg.Length
+        Dim HeaderLength As Integer = ErrMsg.Length
         ErrMsg = ErrMsg & vbCrLf &
-                StrDup(itemp, "-") & vbCrLf &
+                StrDup(HeaderLength, "-") & vbCrLf &
                 "Source:  " & ex.Source & vbCrLf &
                 "Method:  " & ex.TargetSite.ToString & vbCrLf &
                 "Type:  " & ex.GetType().ToString & vbCrLf & vbCrLf &
                 "Message:  " & ex.Message & vbCrLf & vbCrLf &
                 "StackTrace" & vbCrLf &
                 "----------" & vbCrLf &
-                ex.StackTrace & vbCrLf & vbCrLf & StrDup(itemp, "=") & vbCrLf & vbCrLf & vbCrLf
+                ex.StackTrace & vbCrLf & vbCrLf & StrDup(HeaderLength, "=") & vbCrLf & vbCrLf & vbCrLf
 
         ' Make sure the directory exists for the error log file.
         If Not IO.Directory.Exists(MyDataPath) Then IO.Directory.CreateDirectory(MyDataPath)
