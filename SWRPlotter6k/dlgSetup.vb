@@ -19,15 +19,15 @@ Friend Class dlgSetup
     ''' <summary>
     ''' 0.25 lies inside udDelay's designer range of 0.10 to 5.00, in steps of 0.05.
     ''' </summary>
-    Friend Property Delay As Decimal = 25 / 100
+    Friend Property Delay As Decimal = DEFAULT_Delay
 
     Friend Property ErrorMessage As String = ""
 
-    Friend Property ITURegion As Integer = 2
+    Friend Property ITURegion As Integer = DEFAULT_ITU_Region
 
-    Friend Property NrPoints As Integer = 10
+    Friend Property NrPoints As Integer = DEFAULT_NrPoints
 
-    Friend Property PowerLevel As Integer = 5
+    Friend Property PowerLevel As Integer = DEFAULT_PowerLevel
 
     Private Sub dlgSetup_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
@@ -50,10 +50,10 @@ Friend Class dlgSetup
         Me.udPower.Value = Me.PowerLevel
 
         ' Populate the number of points
-        Me.udPoints.Maximum = 35
+        Me.udPoints.Maximum = MAX_NR_POINTS
         ' NumericUpDown throws if Value is outside Minimum..Maximum, so the stored count is capped
         ' at 35 first.
-        Me.udPoints.Value = Math.Min(Me.NrPoints, 35)
+        Me.udPoints.Value = Math.Min(Me.NrPoints, MAX_NR_POINTS)
 
         ' Set Delay    
         Me.udDelay.Value = Me.Delay

@@ -194,7 +194,7 @@ Module modSWRPlotter6k
             dt.Rows.Add(NameOf(MaxSWR), CStr(DEFAULT_MaxSWR))
             dt.Rows.Add("MainWindowPosition", "0,0")
             dt.Rows.Add(NameOf(NrPoints), CStr(DEFAULT_NrPoints))
-            dt.Rows.Add("PowerLevel", "5")
+            dt.Rows.Add(NameOf(PowerLevel), CStr(DEFAULT_PowerLevel))
             dt.Rows.Add("SetupWindowPosition", "0,0")
 
             Dim ds As New DataSet
