@@ -581,17 +581,17 @@ Public Class SSDRlib
 
     Public ReadOnly Property TXSliceName As Char
         Get
-            Dim strName As Char = "?"
+            Dim chrName As Char = "?"
 
             If ((Not IsNothing(CurrentRadio)) _
                         AndAlso CurrentRadio.Connected _
                         AndAlso (CurrentRadio.SliceList.Count > 0) _
                         AndAlso (Not IsNothing(CurrentRadio.TransmitSlice))) Then
 
-                strName = Chr(CurrentRadio.TransmitSlice.Index + 65)
+                chrName = Chr(CurrentRadio.TransmitSlice.Index + 65)
             End If
 
-            Return strName
+            Return chrName
         End Get
     End Property
 
@@ -1132,7 +1132,7 @@ Public Class SSDRlib
             Optional ByRef ErrMsg As String = "") As Boolean
 
         Try
-            Dim lclMemory As New Memory(CurrentRadio)
+            Dim lclMemory As Memory
 
             'FIND MEMORY TO BE UPDATED
             lclMemory = CurrentRadio.FindMemoryByIndex(_index)
@@ -1208,7 +1208,6 @@ Public Class SSDRlib
 #Region "SSDRLIB PRIVATE FUNCTIONS"
 
     Private Function FindRadio(strSerNr As String, ByRef Index As Integer) As Boolean
-        Dim RadioList As New List(Of Radio)
         Dim DoneTime As Date
 
         Index = -1

@@ -1490,8 +1490,7 @@ Module modCommon
             varArray(0) = CStr(0)
             varArray(1) = CStr(0)
         End If
-        Dim TempPoint As New Point(CInt(Val(varArray(0))), CInt(Val(varArray(1))))
-        Return TempPoint
+        Return New Point(CInt(Val(varArray(0))), CInt(Val(varArray(1))))
     End Function
 
     ' THIS ROUTINE CONVERTS THE INPUT NUMBER STRING IN BASE 10 TO A DISPLAY STRING IN BASE 'N'.

@@ -195,7 +195,6 @@ Module modData
     ''' </summary>
     Friend Function GetDataSetValue(ByRef ds As DataSet, strTable As String, strIndexColumn As String, strIndexValue As String, strValueColumn As String, ByRef strValue As String, Optional strDefault As String = Nothing, Optional ByRef ErrMsg As String = "") As Boolean
         Try
-            Dim s As String = strIndexColumn & " = " & "'" & strIndexValue & "'"
             ' Single quotes are doubled so the value stays one string literal in the filter, for
             ' example it's becomes 'it''s'.
             Dim dr() As DataRow = ds.Tables(strTable).Select(strIndexColumn & " = " & "'" & Replace(strIndexValue, "'", "''") & "'")

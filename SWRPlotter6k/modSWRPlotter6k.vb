@@ -273,7 +273,6 @@ Module modSWRPlotter6k
 
             Dim lines = File.ReadAllLines(strFileName)
             Dim items() As String
-            Dim dr As DataRow = dt.NewRow
 
             For i As Integer = 1 To lines.Length - 1
                 items = Split(lines(i), "|")
